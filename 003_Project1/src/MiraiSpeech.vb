@@ -1,0 +1,88 @@
+Imports SpeechLib
+''' <summary>
+''' ReDim takes an upper bound, so each array has Count + 1 slots and the last one stays unfilled;
+''' Count 3 gives 4 slots.
+''' </summary>
+Public Class SKSpeechEventArgs
+    Inherits System.EventArgs
+    Public RecoCount As Integer = 0
+    Public RuleName As String = ""
+    Public values() As Integer
+    Public Words(), ItemName() As String
+    Public Sub New(ByVal Count As Integer)
+        ReDim values(Count)
+        ReDim Words(Count)
+        ReDim ItemName(Count)
+        Me.RecoCount = Count
+    End Sub
+End Class
+Public Class MiraiSpeech
+
+    Private objRecoContext As SpSharedRecoContext
+    Private grammar As ISpeechRecoGrammar
+    Private RecoEnabled As Boolean
+
+    Public Event Recognition As RecognitionEventHandler
+
+
+    ''' <summary>
+    ''' Only rule ID 0 is switched, and grammar must already be assigned before this is set.
+    ''' </summary>
+    Public Property Enabled() As Boolean
+        Get
+            Return RecoEnabled
+        End Get
+        Set(ByVal value As Boolean)
+            RecoEnabled = value
+
+            If RecoEnabled Then
+                grammar.CmdSetRuleIdState(0, SpeechLib.SpeechRuleState.SGDSActive)
+            Else
+                grammar.CmdSetRuleIdState(0, SpeechLib.SpeechRuleState.SGDSInactive)
+            End If
+        End Set
+    End Property
+
+    Public Sub RecoContext_Hypothesis(ByVal streamNumber As Integer, ByVal streamPosition As Object, ByVal Result As ISpeechRecoResult)
+
+    End Sub
+    Public Sub RecoContext_FalseReco(ByVal StreamNumber As Integer, ByVal StreamPosition As Object, ByVal Result As ISpeechRecoResult)
+
+    End Sub
+    Public Sub RecoContext_Recognition(ByVal StreamNumber As Integer, ByVal StreamPosition As Object, ByVal RecognitionType As SpeechLib.SpeechRecognitionType, ByVal Result As ISpeechRecoResult)
+        Dim Text As String
+        Dim Value As Integer
+        Dim RecoItem As String
+        Dim nRuleName As String
+        Dim nCount As Integer
+
+
+        ' Results are dropped while disabled, even if the engine still reports them.
+        If Not RecoEnabled Then Exit Sub
+
+        'set values based on recognition result
+        Text = Result.PhraseInfo.GetText()
+        ' Item(0) is read before Count, so a phrase with no properties fails here instead of
+        ' raising an event with empty arrays.
+        Value = Result.PhraseInfo.Properties.Item(0).Value
+        RecoItem = Result.PhraseInfo.Properties.Item(0).Name()
+        nRuleName = Result.PhraseInfo.Rule.Children.Item(0).Name
+        nCount = Result.PhraseInfo.Properties.Count()
+        Dim e As New SKSpeechEventArgs(nCount)
+        e.RuleName = Result.PhraseInfo.Rule.Children.Item(0).Name()
+        Debug.WriteLine("1")
+        For k As Integer = 0 To nCount - 1
+            e.values(k) = Result.PhraseInfo.Properties.Item(k).Value()
+            e.ItemName(k) = Result.PhraseInfo.Properties.Item(k).Name()
+            ' The k-th word is paired with the k-th property by position only.
+            e.Words(k) = Result.PhraseInfo.GetText(k, 1)
+        Next
+        ' Handlers run synchronously before this method returns.
+        RaiseEvent Recognition(Me, e)
+        Debug.WriteLine("2")
+    End Sub
+
+    Delegate Sub RecognitionEventHandler(ByVal sender As Object, ByVal e As SKSpeechEventArgs)
+
+
+End Class
