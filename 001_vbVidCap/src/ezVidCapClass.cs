@@ -10,7 +10,7 @@ namespace vbVidCap
     /// library or late-bound calls land on the wrong member.
     /// </summary>
     [ComImport, TypeLibType(TypeLibTypeFlags.FControl), Guid("A723F6E7-A3F6-11D2-905C-008029E9B3A6"), ComSourceInterfaces("vbVidCap.__ezVidCap\0\0"), ClassInterface(ClassInterfaceType.None)]
-    public class ezVidCapClass : _ezVidCap, ezVidCap, __ezVidCap_Event, ICapCallBack
+    public partial class ezVidCapClass : _ezVidCap, ezVidCap, __ezVidCap_Event, ICapCallBack
     {
         /// <summary>
         /// DispId -552 is the standard OLE dispatch id for an About box, so containers can find it

@@ -244,7 +244,7 @@ Friend Class Form1
         txtIp.Text = My.Settings.IP
 
         ' ------------- Initializing Geigen ------------------
-        Speech = New MiraiSpeech("SpeechGrammer.xml") ' Instantiate with a Grammar XML file
+        Speech = New MiraiSpeechLib.MiraiSpeech("SpeechGrammer.xml") ' Instantiate with a Grammar XML file
         Speech.Enabled = False
 
         ' CheckBox1.Checked state will be changed, if any error occurs.

@@ -36,6 +36,16 @@ namespace MiraiSpeechLib
 
 		bool RecoEnabled;
 
+		public MiraiSpeech(string GrammarFile)
+		{
+			objRecoContext = new SpeechLib.SpSharedRecoContext();
+			objRecoContext.Recognition += RecoContext_Recognition;
+			objRecoContext.Hypothesis += RecoContext_Hypothesis;
+			objRecoContext.FalseRecognition += RecoContext_FalseReco;
+			grammar = objRecoContext.CreateGrammar(0);
+			grammar.CmdLoadFromFile(GrammarFile, SpeechLib.SpeechLoadOption.SLOStatic);
+		}
+
 		public bool Enabled
 		{
             get

@@ -1,0 +1,67 @@
+Imports System.Diagnostics
+Imports System.Runtime.InteropServices
+Imports Xunit
+
+Public Class StartTests
+    <Fact>
+    Public Sub Form1LoadsWithItsSpeechWrapperOff()
+        UI.Run(Sub()
+                   Using form = UI.StartForm1()
+                       Assert.Equal("MIRAI Voice Control Engine", form.Text)
+                       Dim speech = CType(UI.Member(form, "Speech"), MiraiSpeechLib.MiraiSpeech)
+                       Assert.False(speech.Enabled)
+                       Assert.False(form.CheckBox1.Checked)
+                       Assert.Equal(5, form.cmbSetup.Items.Count)
+                       speech.Enabled = True
+                   End Using
+               End Sub)
+    End Sub
+
+    <StructLayout(LayoutKind.Sequential, Size:=192)>
+    Private Structure XClientMessageEvent
+        Public type As Integer
+        Public serial As IntPtr
+        Public send_event As Integer
+        Public display As IntPtr
+        Public window As IntPtr
+        Public message_type As IntPtr
+        Public format As Integer
+        Public data0 As IntPtr
+    End Structure
+
+    <DllImport("libX11.so.6")> Private Shared Function XOpenDisplay(ByVal name As IntPtr) As IntPtr
+    End Function
+    <DllImport("libX11.so.6")> Private Shared Function XInternAtom(ByVal display As IntPtr, ByVal name As String, ByVal onlyIfExists As Boolean) As IntPtr
+    End Function
+    <DllImport("libX11.so.6")> Private Shared Function XSendEvent(ByVal display As IntPtr, ByVal window As IntPtr, ByVal propagate As Boolean, ByVal mask As IntPtr, ByRef message As XClientMessageEvent) As Integer
+    End Function
+    <DllImport("libX11.so.6")> Private Shared Function XCloseDisplay(ByVal display As IntPtr) As Integer
+    End Function
+
+    ''' <summary>
+    ''' Asks a window to close, as a window manager's close button does.
+    ''' </summary>
+    Private Shared Sub CloseWindow(ByVal window As Long)
+        Const ClientMessage As Integer = 33
+        Dim display As IntPtr = XOpenDisplay(IntPtr.Zero)
+        Dim message As New XClientMessageEvent With {.type = ClientMessage, .window = New IntPtr(window), .format = 32,
+            .message_type = XInternAtom(display, "WM_PROTOCOLS", False), .data0 = XInternAtom(display, "WM_DELETE_WINDOW", False)}
+        XSendEvent(display, message.window, False, IntPtr.Zero, message)
+        XCloseDisplay(display)
+    End Sub
+
+    <Fact>
+    Public Sub ClosingTheProgramEndsIt()
+        Using program = Process.Start(New ProcessStartInfo("mono", "Project1.exe") With {.UseShellExecute = False, .RedirectStandardInput = True})
+            Dim search = Process.Start(New ProcessStartInfo("xdotool", "search --sync --name ""MIRAI Voice Control Engine""") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Dim window As Long = CLng(search.StandardOutput.ReadLine())
+            ' Asked again until it ends, in case the first request comes before the form is ready.
+            For tries As Integer = 1 To 30
+                CloseWindow(window)
+                If program.WaitForExit(1000) Then Exit For
+            Next
+            Assert.True(program.HasExited)
+            Assert.Equal(0, program.ExitCode)
+        End Using
+    End Sub
+End Class
