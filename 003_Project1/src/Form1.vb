@@ -537,6 +537,8 @@ Friend Class Form1
                     .Connect(ip, intPortNo)
 
                     objNetStream = .GetStream()
+                    Speech.Enabled = True
+                    CheckBox1.Checked = Speech.Enabled
 
                 Catch ex As System.Exception
                     MsgBox(ex.Message)
@@ -545,8 +547,6 @@ Friend Class Form1
                     chkTcp.Checked = False
                 End Try
             End With
-            Speech.Enabled = True
-            CheckBox1.Checked = Speech.Enabled
 
         Else
             Speech.Enabled = False

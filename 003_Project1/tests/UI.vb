@@ -1,5 +1,10 @@
+Imports System.Net
+Imports System.Net.Sockets
 Imports System.Reflection
 Imports System.Threading
+
+' The tests share port 5001 and the display, so they run one at a time.
+<Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
 ''' Runs the program's forms in the test process, each test on a thread of its own (the forms'
@@ -51,6 +56,29 @@ Friend Module UI
         Return texts
     End Function
 
+    ''' <summary>
+    ''' Form1 connected to a listener of the test's own on 127.0.0.1:5001, as a user connects it.
+    ''' </summary>
+    Public Function Connect(ByVal form As Global.Project1.Form1, ByVal robot As Robot) As Robot
+        form.txtIp.Text = "127.0.0.1"
+        form.chkTcp.Checked = True
+        robot.Accept()
+        Return robot
+    End Function
+
+    ''' <summary>
+    ''' Runs a protected or private method of an object, such as a key or an event handler.
+    ''' </summary>
+    Public Function Invoke(ByVal target As Object, ByVal name As String, ParamArray args As Object()) As Object
+        Dim type As Type = target.GetType()
+        Dim method As MethodInfo = Nothing
+        While method Is Nothing
+            method = type.GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance)
+            type = type.BaseType
+        End While
+        Return method.Invoke(target, args)
+    End Function
+
     Private Function MessageText(ByVal box As Form) As String
         Dim field As FieldInfo = box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
         Return CStr(field.GetValue(box))
@@ -66,3 +94,62 @@ Friend Module UI
         Return form.GetType().GetField(name, ALL).GetValue(form)
     End Function
 End Module
+
+''' <summary>
+''' The robot's side of the link: a listener on 127.0.0.1:5001 that reads the packets that arrive.
+''' </summary>
+Friend Class Robot
+    Implements IDisposable
+
+    Private ReadOnly listener As New TcpListener(IPAddress.Loopback, 5001)
+    Private client As TcpClient
+
+    Public Sub New()
+        listener.Start()
+    End Sub
+
+    Public Sub Accept()
+        client = listener.AcceptTcpClient()
+        client.GetStream().ReadTimeout = 5000
+    End Sub
+
+    ''' <summary>
+    ''' The next packet of the given length, or Nothing when the program has disconnected.
+    ''' </summary>
+    Public Function Packet(ByVal length As Integer) As Byte()
+        Dim bytes(length - 1) As Byte
+        Dim read As Integer = 0
+        While read < length
+            Dim count As Integer = client.GetStream().Read(bytes, read, length - read)
+            If count = 0 Then Return Nothing
+            read += count
+        End While
+        Return bytes
+    End Function
+
+    ''' <summary>
+    ''' The codes (byte 13) of the next command packets.
+    ''' </summary>
+    Public Function Codes(ByVal count As Integer) As Integer()
+        Return Enumerable.Range(0, count).Select(Function(i) CInt(Packet(18)(13))).ToArray()
+    End Function
+
+    ''' <summary>
+    ''' True when nothing arrives before the program's side closes or the time runs out.
+    ''' </summary>
+    Public Function Quiet() As Boolean
+        client.GetStream().ReadTimeout = 300
+        Try
+            Return client.GetStream().Read(New Byte(0) {}, 0, 1) = 0
+        Catch ex As IO.IOException
+            Return True
+        Finally
+            client.GetStream().ReadTimeout = 5000
+        End Try
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If client IsNot Nothing Then client.Close()
+        listener.Stop()
+    End Sub
+End Class
