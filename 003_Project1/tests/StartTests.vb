@@ -53,11 +53,12 @@ Public Class StartTests
     <Fact>
     Public Sub ClosingTheProgramEndsIt()
         Using program = Process.Start(New ProcessStartInfo("mono", "Project1.exe") With {.UseShellExecute = False, .RedirectStandardInput = True})
-            Dim search = Process.Start(New ProcessStartInfo("xdotool", "search --sync --name ""MIRAI Voice Control Engine""") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-            Dim window As Long = CLng(search.StandardOutput.ReadLine())
-            ' Asked again until it ends, in case the first request comes before the form is ready.
+            ' Asked until it ends: its window may not be there yet, or not yet ready.
             For tries As Integer = 1 To 30
-                CloseWindow(window)
+                Dim search = Process.Start(New ProcessStartInfo("xdotool", "search --name ""MIRAI Voice Control Engine""") With {.UseShellExecute = False, .RedirectStandardOutput = True})
+                For Each window As String In search.StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+                    CloseWindow(CLng(window))
+                Next
                 If program.WaitForExit(1000) Then Exit For
             Next
             Assert.True(program.HasExited)

@@ -7,34 +7,78 @@ Imports System.Threading
 <Assembly: Xunit.CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Runs the program's forms in the test process, each test on a thread of its own (the forms'
-''' default instances are kept per thread), and answers the message boxes they open.
+''' Runs the program's forms in the test process, all tests on one thread as in the program
+''' (Mono's WinForms posts to the first thread that uses it), and answers the message boxes they open.
 ''' </summary>
 Friend Module UI
+    Private ReadOnly tests As New Concurrent.BlockingCollection(Of Action)
+
     Public Sub Run(ByVal test As Action)
         Dim failure As Exception = Nothing
+        Using done As New ManualResetEvent(False)
+            tests.Add(Sub()
+                          Try
+                              test()
+                          Catch ex As Exception
+                              failure = ex
+                          End Try
+                          done.Set()
+                      End Sub)
+            done.WaitOne()
+        End Using
+        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
+    End Sub
+
+    Sub New()
         Dim thread As New Thread(Sub()
-                                     Try
+                                     For Each test As Action In tests.GetConsumingEnumerable()
                                          test()
-                                     Catch ex As Exception
-                                         failure = ex
-                                     End Try
+                                         ' The form's speech wrapper goes on hearing after the test:
+                                         ' switched off, it acts on nothing more. The pump lets the
+                                         ' closed windows go.
+                                         If started IsNot Nothing Then CType(Member(started, "Speech"), MiraiSpeechLib.MiraiSpeech).Enabled = False
+                                         started = Nothing
+                                         Application.DoEvents()
+                                     Next
                                  End Sub)
+        thread.IsBackground = True
         thread.SetApartmentState(ApartmentState.STA)
         thread.Start()
-        thread.Join()
-        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
     End Sub
 
     ''' <summary>
     ''' Form1 as the program makes it, shown and loaded. The caller disposes of it.
     ''' </summary>
+    Private ReadOnly microphone As New Microphone()
+    Private started As Global.Project1.Form1
+
     Public Function StartForm1() As Global.Project1.Form1
+        ' The speech recognizer hears standard input from the first speech wrapper on.
+        Console.SetIn(microphone)
         Dim form As Global.Project1.Form1 = Global.Project1.My.MyProject.Forms.Form1
+        started = form
         form.Show()
         Application.DoEvents()
         Return form
     End Function
+
+    ''' <summary>
+    ''' Says a phrase to the recognizer, heard when the form's message loop runs next.
+    ''' </summary>
+    Public Sub Speak(ByVal phrase As String)
+        microphone.Lines.Add(phrase)
+    End Sub
+
+    ''' <summary>
+    ''' Says a phrase to the recognizer, and lets the form act on what it hears.
+    ''' </summary>
+    Public Sub Say(ByVal phrase As String)
+        Speak(phrase)
+        For wait As Integer = 1 To 30
+            Application.DoEvents()
+            Thread.Sleep(10)
+        Next
+    End Sub
 
     ''' <summary>
     ''' Closes each message box that opens while this runs, and gives their texts.
@@ -152,4 +196,17 @@ Friend Class Robot
         If client IsNot Nothing Then client.Close()
         listener.Stop()
     End Sub
+End Class
+
+''' <summary>
+''' Standard input as the speech recognizer reads it: the lines that a test says.
+''' </summary>
+Friend Class Microphone
+    Inherits IO.TextReader
+
+    Public ReadOnly Lines As New Concurrent.BlockingCollection(Of String)
+
+    Public Overrides Function ReadLine() As String
+        Return Lines.Take()
+    End Function
 End Class

@@ -2,12 +2,14 @@
 // recognizer host that are not here. It holds only the members that the two MiraiSpeech files use.
 // It reads SAPI's XML grammar format (GRAMMAR, RULE with NAME, TOPLEVEL and ID, RULEREF, L with
 // PROPNAME, P with VAL), keeps each rule's state and matches phrases against the active top-level
-// rules.
+// rules. The shared recognizer hears typed text instead of sound: each line on the program's
+// standard input is one utterance.
 namespace SpeechLib
 {
     using System;
     using System.Collections.Generic;
     using System.Linq;
+    using System.Threading;
     using System.Xml.Linq;
 
     public enum SpeechRuleState { SGDSInactive = 0, SGDSActive = 1 }
@@ -27,7 +29,78 @@ namespace SpeechLib
         public event HypothesisEventHandler Hypothesis;
         public event FalseRecognitionEventHandler FalseRecognition;
 
+        static readonly List<SpSharedRecoContext> contexts = new List<SpSharedRecoContext>();
+        static Thread recognizer;
+
         readonly List<ISpeechRecoGrammar> grammars = new List<ISpeechRecoGrammar>();
+        readonly SynchronizationContext creator;
+        int position;
+
+        /// <summary>
+        /// Events come on the thread that created the context, through its SynchronizationContext.
+        /// </summary>
+        public SpSharedRecoContext()
+        {
+            creator = SynchronizationContext.Current ?? new SynchronizationContext();
+            lock (contexts)
+            {
+                contexts.Add(this);
+                if (recognizer == null)
+                {
+                    recognizer = new Thread(Listen) { IsBackground = true, Name = "recognizer" };
+                    recognizer.Start();
+                }
+            }
+        }
+
+        /// <summary>The shared recognizer: hands each line of standard input to every context.</summary>
+        static void Listen()
+        {
+            string line;
+            while ((line = Console.In.ReadLine()) != null)
+            {
+                string heard = line;
+                lock (contexts)
+                {
+                    foreach (SpSharedRecoContext context in contexts)
+                    {
+                        try
+                        {
+                            context.creator.Post(_ => context.Hear(heard), null);
+                        }
+                        catch (Exception)
+                        {
+                            // The thread that created that context has gone.
+                        }
+                    }
+                }
+            }
+        }
+
+        /// <summary>
+        /// Matches an utterance against the active rules: Recognition for a phrase of theirs,
+        /// FalseRecognition for anything else, nothing while no rule is active.
+        /// </summary>
+        void Hear(string line)
+        {
+            List<ISpeechRecoGrammar> listening = grammars.Where(g => g.Listening).ToList();
+            if (listening.Count == 0) return;
+            string[] words = ISpeechRecoGrammar.Words(line);
+            ISpeechPhraseInfo phrase = listening.Select(g => g.Match(words)).FirstOrDefault(p => p != null);
+            position++;
+            if (phrase == null)
+            {
+                FalseRecognitionEventHandler handler = FalseRecognition;
+                if (handler != null)
+                    handler(1, position, new ISpeechRecoResult(new ISpeechPhraseInfo(words, null, new List<ISpeechPhraseProperty>())));
+            }
+            else
+            {
+                RecognitionEventHandler handler = Recognition;
+                if (handler != null)
+                    handler(1, position, SpeechRecognitionType.SRTStandard, new ISpeechRecoResult(phrase));
+            }
+        }
 
         public ISpeechRecoGrammar CreateGrammar(object GrammarId = null)
         {
