@@ -370,7 +370,7 @@ Friend Class Form1
         End If
     End Sub
 
-    Private Sub cmbSetup_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub cmbSetup_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmbSetup.SelectedIndexChanged
         ' Index 0 is the dummy "Set Up" entry, so Format becomes 0 after subtracting 1. Resetting
         ' to 0 below maps to -1 and opens nothing.
         Select Case cmbSetup.SelectedIndex - 1
