@@ -38,6 +38,8 @@ Friend Module UI
                                          ' closed windows go.
                                          If started IsNot Nothing Then CType(Member(started, "Speech"), MiraiSpeechLib.MiraiSpeech).Enabled = False
                                          started = Nothing
+                                         ' The video window outlives Form1: each test starts without it.
+                                         Global.Project1.My.MyProject.Forms.frmVideo = Nothing
                                          Application.DoEvents()
                                      Next
                                  End Sub)
