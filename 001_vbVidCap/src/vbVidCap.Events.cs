@@ -1,7 +1,6 @@
 namespace vbVidCap
 {
     using System;
-    using System.Collections;
     using System.Runtime.InteropServices;
 
     /// <summary>

@@ -29,13 +29,9 @@ Public Class StartTests
         Public data0 As IntPtr
     End Structure
 
-    <DllImport("libX11.so.6")> Private Shared Function XOpenDisplay(ByVal name As IntPtr) As IntPtr
-    End Function
     <DllImport("libX11.so.6")> Private Shared Function XInternAtom(ByVal display As IntPtr, ByVal name As String, ByVal onlyIfExists As Boolean) As IntPtr
     End Function
     <DllImport("libX11.so.6")> Private Shared Function XSendEvent(ByVal display As IntPtr, ByVal window As IntPtr, ByVal propagate As Boolean, ByVal mask As IntPtr, ByRef message As XClientMessageEvent) As Integer
-    End Function
-    <DllImport("libX11.so.6")> Private Shared Function XCloseDisplay(ByVal display As IntPtr) As Integer
     End Function
 
     ''' <summary>
@@ -43,11 +39,11 @@ Public Class StartTests
     ''' </summary>
     Private Shared Sub CloseWindow(ByVal window As Long)
         Const ClientMessage As Integer = 33
-        Dim display As IntPtr = XOpenDisplay(IntPtr.Zero)
+        Dim display As IntPtr = UI.XOpenDisplay(IntPtr.Zero)
         Dim message As New XClientMessageEvent With {.type = ClientMessage, .window = New IntPtr(window), .format = 32,
             .message_type = XInternAtom(display, "WM_PROTOCOLS", False), .data0 = XInternAtom(display, "WM_DELETE_WINDOW", False)}
         XSendEvent(display, message.window, False, IntPtr.Zero, message)
-        XCloseDisplay(display)
+        UI.XCloseDisplay(display)
     End Sub
 
     <Fact>

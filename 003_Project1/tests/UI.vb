@@ -13,12 +13,19 @@ Imports System.Threading
 Friend Module UI
     Private ReadOnly tests As New Concurrent.BlockingCollection(Of Action)
 
+    Private ReadOnly microphone As New Microphone()
+    Private started As Global.Project1.Form1
+
     Public Sub Run(ByVal test As Action)
         Dim failure As Exception = Nothing
         Using done As New ManualResetEvent(False)
             tests.Add(Sub()
                           Try
-                              test()
+                              Try
+                                  test()
+                              Finally
+                                  Clean()
+                              End Try
                           Catch ex As Exception
                               failure = ex
                           End Try
@@ -29,18 +36,25 @@ Friend Module UI
         If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
     End Sub
 
+    <Runtime.InteropServices.DllImport("libX11.so.6")> Friend Function XOpenDisplay(ByVal name As IntPtr) As IntPtr
+    End Function
+    <Runtime.InteropServices.DllImport("libX11.so.6")> Friend Function XCloseDisplay(ByVal display As IntPtr) As Integer
+    End Function
+
     Sub New()
+        ' The X server refuses connections for a moment while it resets, after its last client
+        ' has gone; the forms' first connection waits for one that it takes.
+        For wait As Integer = 1 To 100
+            Dim display As IntPtr = XOpenDisplay(IntPtr.Zero)
+            If display <> IntPtr.Zero Then
+                XCloseDisplay(display)
+                Exit For
+            End If
+            System.Threading.Thread.Sleep(100)
+        Next
         Dim thread As New Thread(Sub()
                                      For Each test As Action In tests.GetConsumingEnumerable()
                                          test()
-                                         ' The form's speech wrapper goes on hearing after the test:
-                                         ' switched off, it acts on nothing more. The pump lets the
-                                         ' closed windows go.
-                                         If started IsNot Nothing Then CType(Member(started, "Speech"), MiraiSpeechLib.MiraiSpeech).Enabled = False
-                                         started = Nothing
-                                         ' The video window outlives Form1: each test starts without it.
-                                         Global.Project1.My.MyProject.Forms.frmVideo = Nothing
-                                         Application.DoEvents()
                                      Next
                                  End Sub)
         thread.IsBackground = True
@@ -49,11 +63,19 @@ Friend Module UI
     End Sub
 
     ''' <summary>
+    ''' After a test: its form's speech wrapper, which goes on hearing, switched off; no video
+    ''' window (it outlives Form1); the closed windows let go.
+    ''' </summary>
+    Private Sub Clean()
+        If started IsNot Nothing Then CType(Member(started, "Speech"), MiraiSpeechLib.MiraiSpeech).Enabled = False
+        started = Nothing
+        Global.Project1.My.MyProject.Forms.frmVideo = Nothing
+        Application.DoEvents()
+    End Sub
+
+    ''' <summary>
     ''' Form1 as the program makes it, shown and loaded. The caller disposes of it.
     ''' </summary>
-    Private ReadOnly microphone As New Microphone()
-    Private started As Global.Project1.Form1
-
     Public Function StartForm1() As Global.Project1.Form1
         ' The speech recognizer hears standard input from the first speech wrapper on.
         Console.SetIn(microphone)

@@ -282,24 +282,30 @@ namespace SpeechLib
         public ISpeechPhraseRules Children { get; private set; }
     }
 
-    public class ISpeechPhraseRules
+    /// <summary>A read-only list, as SAPI's collections give their items.</summary>
+    public class SpeechList<T>
     {
-        readonly List<ISpeechPhraseRule> rules;
+        readonly List<T> items;
 
-        internal ISpeechPhraseRules(List<ISpeechPhraseRule> rules)
+        internal SpeechList(List<T> items)
         {
-            this.rules = rules;
+            this.items = items;
         }
 
         public int Count
         {
-            get { return rules.Count; }
+            get { return items.Count; }
         }
 
-        public ISpeechPhraseRule Item(int Index)
+        public T Item(int Index)
         {
-            return rules[Index];
+            return items[Index];
         }
+    }
+
+    public class ISpeechPhraseRules : SpeechList<ISpeechPhraseRule>
+    {
+        internal ISpeechPhraseRules(List<ISpeechPhraseRule> rules) : base(rules) { }
     }
 
     public class ISpeechPhraseProperty
@@ -315,23 +321,8 @@ namespace SpeechLib
         public object Value { get; private set; }
     }
 
-    public class ISpeechPhraseProperties
+    public class ISpeechPhraseProperties : SpeechList<ISpeechPhraseProperty>
     {
-        readonly List<ISpeechPhraseProperty> properties;
-
-        internal ISpeechPhraseProperties(List<ISpeechPhraseProperty> properties)
-        {
-            this.properties = properties;
-        }
-
-        public int Count
-        {
-            get { return properties.Count; }
-        }
-
-        public ISpeechPhraseProperty Item(int Index)
-        {
-            return properties[Index];
-        }
+        internal ISpeechPhraseProperties(List<ISpeechPhraseProperty> properties) : base(properties) { }
     }
 }
