@@ -194,6 +194,10 @@ Friend Class Form1
 
         frmVideo.Close()
 
+        ' Message boxes stay owned forms under Mono: disposed here, Exit doesn't finalize them after the fonts.
+        For Each owned As Form In Me.OwnedForms
+            owned.Dispose()
+        Next
         System.Environment.Exit(0)
 
         Me.Close()

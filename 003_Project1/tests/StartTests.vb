@@ -46,13 +46,33 @@ Public Class StartTests
         UI.XCloseDisplay(display)
     End Sub
 
+    ''' <summary>
+    ''' What xdotool prints, a line an item.
+    ''' </summary>
+    Private Shared Function Xdotool(ByVal args As String) As String()
+        Dim run = Process.Start(New ProcessStartInfo("xdotool", args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        Return run.StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+    End Function
+
     <Fact>
-    Public Sub ClosingTheProgramEndsIt()
+    Public Sub ClosingTheProgramAfterAMessageEndsIt()
         Using program = Process.Start(New ProcessStartInfo("mono", "Project1.exe") With {.UseShellExecute = False, .RedirectStandardInput = True})
-            ' Asked until it ends: its window may not be there yet, or not yet ready.
+            ' F12 without a connection shows "Not cnnected", asked until a message box is there
+            ' (the window may not be there yet, or not yet ready), then answered with Enter.
             For tries As Integer = 1 To 30
-                Dim search = Process.Start(New ProcessStartInfo("xdotool", "search --name ""MIRAI Voice Control Engine""") With {.UseShellExecute = False, .RedirectStandardOutput = True})
-                For Each window As String In search.StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+                For Each window As String In Xdotool("search --name ""MIRAI Voice Control Engine""")
+                    Xdotool("windowfocus --sync " & window & " key F12")
+                Next
+                Threading.Thread.Sleep(1000)
+                If Xdotool("search --name ^OK$").Length > 0 Then Exit For
+            Next
+            For tries As Integer = 1 To 10
+                If Xdotool("search --name ^OK$").Length = 0 Then Exit For
+                Xdotool("key Return")
+                Threading.Thread.Sleep(500)
+            Next
+            For tries As Integer = 1 To 30
+                For Each window As String In Xdotool("search --name ""MIRAI Voice Control Engine""")
                     CloseWindow(CLng(window))
                 Next
                 If program.WaitForExit(1000) Then Exit For
