@@ -50,8 +50,9 @@ Public Class StartTests
     ''' What xdotool prints, a line an item.
     ''' </summary>
     Private Shared Function Xdotool(ByVal args As String) As String()
-        Dim run = Process.Start(New ProcessStartInfo("xdotool", args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
-        Return run.StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+        Using run = Process.Start(New ProcessStartInfo("xdotool", args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Return run.StandardOutput.ReadToEnd().Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+        End Using
     End Function
 
     <Fact>
