@@ -26,10 +26,10 @@ Partial Public Module CxCore
         axes.width = cvRound(box.size.height / 2.0F)
         axes.height = cvRound(box.size.width / 2.0F)
 
-        ' The box angle is treated as radians and converted to the degrees cvEllipse expects, so
-        ' 1.5708 becomes about 90. Start 0 and end 360 draw the whole outline.
+        ' The box angle is already in the degrees cvEllipse expects. Start 0 and end 360 draw the
+        ' whole outline.
         cvEllipse(img, cvPointFrom32f(box.center), axes, _
-                  box.angle * 180.0F / Math.PI, 0, 360, _
+                  box.angle, 0, 360, _
                   color, thickness, line_type, shift)
     End Sub
 

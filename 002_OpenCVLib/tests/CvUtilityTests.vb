@@ -45,6 +45,12 @@ Public Class CvUtilityTests
         Assert.Equal(255, Pixel(image, 60, 50))
         Assert.Equal(255, Pixel(image, 50, 70))
         Assert.Equal(0, Pixel(image, 70, 50))
+        ' The box angle is in degrees: turned by 90 the half-axes are 20 across and 10 down.
+        CxCore.cvZero(image)
+        box.angle = 90
+        CxCore.cvEllipseBox(image, box, New CvScalar(255, 0, 0, 0), 1, 8, 0)
+        Assert.Equal(255, Pixel(image, 70, 50))
+        Assert.Equal(255, Pixel(image, 50, 60))
         CxCore.cvReleaseImage(image)
     End Sub
 
