@@ -62,20 +62,21 @@ Public Class MiraiSpeech
 
         'set values based on recognition result
         Text = Result.PhraseInfo.GetText()
-        ' Item(0) is read before Count, so a phrase with no properties fails here instead of
-        ' raising an event with empty arrays.
-        Value = Result.PhraseInfo.Properties.Item(0).Value
-        RecoItem = Result.PhraseInfo.Properties.Item(0).Name()
-        nRuleName = Result.PhraseInfo.Rule.Children.Item(0).Name
+        ' A phrase may have no properties or no child rule: then 0 and empty names.
+        If Result.PhraseInfo.Properties.Count() > 0 Then
+            Value = Result.PhraseInfo.Properties.Item(0).Value
+            RecoItem = Result.PhraseInfo.Properties.Item(0).Name()
+        End If
+        nRuleName = If(Result.PhraseInfo.Rule.Children.Count > 0, Result.PhraseInfo.Rule.Children.Item(0).Name, "")
         nCount = Result.PhraseInfo.Properties.Count()
         Dim e As New SKSpeechEventArgs(nCount)
-        e.RuleName = Result.PhraseInfo.Rule.Children.Item(0).Name()
+        e.RuleName = nRuleName
         Debug.WriteLine("1")
         For k As Integer = 0 To nCount - 1
             e.values(k) = Result.PhraseInfo.Properties.Item(k).Value()
             e.ItemName(k) = Result.PhraseInfo.Properties.Item(k).Name()
-            ' The k-th word is paired with the k-th property by position only.
-            e.Words(k) = Result.PhraseInfo.GetText(k, 1)
+            ' The words that the k-th property covers.
+            e.Words(k) = Result.PhraseInfo.GetText(Result.PhraseInfo.Properties.Item(k).FirstElement, Result.PhraseInfo.Properties.Item(k).NumberOfElements)
         Next
         ' Handlers run synchronously before this method returns.
         RaiseEvent Recognition(Me, e)

@@ -81,25 +81,23 @@ namespace MiraiSpeechLib
 			if(!RecoEnabled) return;
 			
 			string resultString = Result.PhraseInfo.GetText(0, -1, true);
-			// Reads property 0 and the first child rule before any count check, so a phrase with
-			// no semantic properties or no child rule fails here, before the loop runs.
-			int direction = Conversions.ToInteger(Result.PhraseInfo.Properties.Item(0).Value);
-			string itemname = Result.PhraseInfo.Properties.Item(0).Name;
-			string RuleName = Result.PhraseInfo.Rule.Children.Item(0).Name;
+			// A phrase may have no semantic property or no child rule: then 0 and empty names.
+			int direction = Result.PhraseInfo.Properties.Count > 0 ? Conversions.ToInteger(Result.PhraseInfo.Properties.Item(0).Value) : 0;
+			string itemname = Result.PhraseInfo.Properties.Count > 0 ? Result.PhraseInfo.Properties.Item(0).Name : "";
+			string RuleName = Result.PhraseInfo.Rule.Children.Count > 0 ? Result.PhraseInfo.Rule.Children.Item(0).Name : "";
 
 			int pcount = Result.PhraseInfo.Properties.Count;
 			//Alles Initialisieren:
 			SKSpeechEventArgs speechArgs = new SKSpeechEventArgs(pcount);
-			speechArgs.RuleName = Result.PhraseInfo.Rule.Children.Item(0).Name;
+			speechArgs.RuleName = RuleName;
 			
 			Debug.WriteLine("1");
 			for (int i = 0; i <= pcount - 1; i++)
             {
                 speechArgs.values[i] = Conversions.ToInteger(Result.PhraseInfo.Properties.Item(i).Value);
                 speechArgs.ItemName[i] = Result.PhraseInfo.Properties.Item(i).Name;
-                // Takes one word per property index, so Words[i] lines up with ItemName[i] only
-                // when each property maps to the element at the same position.
-                speechArgs.Words[i] = Result.PhraseInfo.GetText(i, 1, true);
+                // The words that the property covers.
+                speechArgs.Words[i] = Result.PhraseInfo.GetText(Result.PhraseInfo.Properties.Item(i).FirstElement, Result.PhraseInfo.Properties.Item(i).NumberOfElements, true);
 			}
 
             var handler = Recognition;

@@ -44,6 +44,18 @@ public class MiraiSpeechTests
         Assert.Equal("robot", args.RuleName);
         Assert.False(heard.TryTake(out args, 500));
 
+        // A phrase with no semantic property and no child rule is raised with none.
+        string plain = Path.GetTempFileName();
+        File.WriteAllText(plain, "<GRAMMAR><RULE NAME=\"greeting\" TOPLEVEL=\"ACTIVE\">hello there</RULE></GRAMMAR>");
+        var greeting = new MiraiSpeech(plain);
+        greeting.Recognition += (sender, e) => heard.Add(e);
+        greeting.Enabled = true;
+        microphone.Lines.Add("hello there");
+        Assert.True(heard.TryTake(out args, 5000));
+        Assert.Equal(0, args.RecoCount);
+        Assert.Equal("", args.RuleName);
+        File.Delete(plain);
+
         Assert.Throws<FileNotFoundException>(() => new MiraiSpeech("NoSuchGrammar.xml"));
     }
 }

@@ -218,7 +218,7 @@ namespace SpeechLib
                     foreach (Way way in Sequence(element.Nodes().ToList(), 0, words, at))
                     {
                         if (val == null || propName == null) yield return way;
-                        else yield return new Way(way.Pos, new List<ISpeechPhraseProperty>(way.Props) { new ISpeechPhraseProperty(propName, Value(val.Value)) }, way.Rules);
+                        else yield return new Way(way.Pos, new List<ISpeechPhraseProperty>(way.Props) { new ISpeechPhraseProperty(propName, Value(val.Value), at.Pos, way.Pos - at.Pos) }, way.Rules);
                     }
                     break;
             }
@@ -310,15 +310,22 @@ namespace SpeechLib
 
     public class ISpeechPhraseProperty
     {
-        internal ISpeechPhraseProperty(string name, object value)
+        internal ISpeechPhraseProperty(string name, object value, int firstElement, int numberOfElements)
         {
             Name = name;
             Value = value;
+            FirstElement = firstElement;
+            NumberOfElements = numberOfElements;
         }
 
         public string Name { get; private set; }
 
         public object Value { get; private set; }
+
+        /// <summary>The words of the phrase that the property covers.</summary>
+        public int FirstElement { get; private set; }
+
+        public int NumberOfElements { get; private set; }
     }
 
     public class ISpeechPhraseProperties : SpeechList<ISpeechPhraseProperty>
