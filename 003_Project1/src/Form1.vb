@@ -302,7 +302,7 @@ Friend Class Form1
             Catch ex As System.Exception
                 MsgBox(ex.Message)
             End Try
-        ElseIf 240 < a <= 255 Then
+        ElseIf 240 < a AndAlso a <= 255 Then
             ' Codes 241 to 247 send keystrokes to the focused window ("%" is Alt, so "%Q" is
             ' Alt+Q); 248 toggles the video preview.
             If a = 241 Then
@@ -400,9 +400,8 @@ Friend Class Form1
     Private Sub txtCap_TextChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtCap.TextChanged
         Dim s As String
 
-        ' Empty text counts as 1 second; other text must be numeric for CInt. The raw text is
-        ' saved even when empty.
-        If txtCap.Text = "" Then
+        ' Empty or non-numeric text counts as 1 second. The raw text is saved even so.
+        If txtCap.Text = "" OrElse Not IsNumeric(txtCap.Text) Then
             s = "1"
         Else
             s = txtCap.Text
@@ -804,16 +803,19 @@ Friend Class Form1
 
         txtDb.Text = curPath
 
-        mCascade = CxCore.cvLoad(cascade_name, IntPtr.Zero, IntPtr.Zero, IntPtr.Zero)
+        ' The cascade and the storage of an earlier run are used again.
+        If mCascade = IntPtr.Zero Then mCascade = CxCore.cvLoad(cascade_name, IntPtr.Zero, IntPtr.Zero, IntPtr.Zero)
 
         If mCascade = IntPtr.Zero Then
             Console.WriteLine("ERROR: Could not load classifier cascade")
             Console.WriteLine("Usage: facedetect --cascade=""<cascade_path>"" [filename|camera_index]")
+            MsgBox("ERROR: Could not load classifier cascade")
+            chkFace.Checked = False
             Return
         End If
 
 
-        mStorage = CxCore.cvCreateMemStorage(0)
+        If mStorage = IntPtr.Zero Then mStorage = CxCore.cvCreateMemStorage(0)
 
         'Quest Reading Image or Camera
         device = 0

@@ -35,8 +35,9 @@ Friend Class frmVideo
         picCap.Visible = True
         ezVidCap1.Visible = False
 
-        ' Dir returns only the bare file name, without its folder.
-        args = FileSystem.Dir(My.Application.Info.DirectoryPath & "\capture.avi")
+        ' Dir returns only the bare file name, so the folder goes before it; the quotes keep a
+        ' path with spaces one name for MCI.
+        args = """" & My.Application.Info.DirectoryPath & "\" & FileSystem.Dir(My.Application.Info.DirectoryPath & "\capture.avi") & """"
 
         SendString("open " & args)
         ' MCI draws the video into picCap through its window handle, passed as text.
@@ -64,6 +65,8 @@ Friend Class frmVideo
         ' FromFile keeps capture.bmp locked until the image is disposed, so the next SaveDIB can
         ' write the file again.
         picCap.Image = System.Drawing.Image.FromFile(My.Application.Info.DirectoryPath & "\capture.bmp")
+        ' Painted now, as the UI thread sleeps before any repaint.
+        picCap.Refresh()
         Thread.Sleep(1000)
         picCap.Visible = False
         With picCap

@@ -49,7 +49,10 @@ Public Class VideoTests
                        IO.File.Delete(file)
                        Assert.Equal({"File not found"}, UI.Answering(Sub() Video.btnView.PerformClick()))
 
+                       Dim shown As Boolean = False
+                       AddHandler Video.picCap.Paint, Sub() shown = Video.picCap.Image IsNot Nothing
                        Video.btnSaveDIB.PerformClick()
+                       Assert.True(shown)
                        Using saved As New System.Drawing.Bitmap(file)
                            Assert.Equal(Video.ezVidCap1.Size, saved.Size)
                        End Using
@@ -110,6 +113,8 @@ Public Class VideoTests
                        form.txtCap.Text = "12"
                        Assert.Equal(12, Video.ezVidCap1.TimeLimit)
                        form.txtCap.Text = ""
+                       Assert.Equal(1, Video.ezVidCap1.TimeLimit)
+                       form.txtCap.Text = "a"
                        Assert.Equal(1, Video.ezVidCap1.TimeLimit)
                        UI.Invoke(form.txtCap, "OnClick", EventArgs.Empty)
                        Assert.Equal("5", form.txtCap.Text)
