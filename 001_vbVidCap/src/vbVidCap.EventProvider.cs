@@ -34,30 +34,14 @@ namespace vbVidCap {
         } 
 
         private void Init() {
-            IConnectionPoint tmp = null;
+            IConnectionPoint connectionPoint;
             // This is the interface ID passed to FindConnectionPoint to pick the outgoing event
             // interface.
-            Guid tmp2 = new Guid(new Byte[] {
-                    (Byte)236, 
-                    (Byte)246, 
-                    (Byte)35, 
-                    (Byte)167, 
-                    (Byte)246, 
-                    (Byte)163, 
-                    (Byte)210, 
-                    (Byte)17, 
-                    (Byte)144, 
-                    (Byte)92, 
-                    (Byte)0, 
-                    (Byte)128, 
-                    (Byte)41, 
-                    (Byte)233, 
-                    (Byte)179, 
-                    (Byte)166});
+            Guid eventInterfaceId = typeof(__ezVidCap).GUID;
             // This throws a COM exception if the component has no connection point for that
             // interface. Because it throws before either field is assigned, both stay unchanged.
-            m_ConnectionPointContainer.FindConnectionPoint(ref tmp2, out tmp);
-            m_ConnectionPoint = ((IConnectionPoint)(tmp));
+            m_ConnectionPointContainer.FindConnectionPoint(ref eventInterfaceId, out connectionPoint);
+            m_ConnectionPoint = connectionPoint;
             // A fresh list is created each time, because the last remove sets it to null together
             // with the connection point.
             m_aEventSinkHelpers = new ArrayList();
@@ -74,14 +58,12 @@ namespace vbVidCap {
                     this.Init();
                 }
                 __ezVidCap_SinkHelper sinkHelper = new __ezVidCap_SinkHelper();
-                int tmp = 0;
                 // Advise runs before the helper is stored, so if it throws, nothing is added and
                 // no cookie is kept. Adding the same handler twice gives two helpers and two
                 // cookies, and it then takes two removes to drop both.
-                m_ConnectionPoint.Advise(sinkHelper, out tmp);
                 // The cookie is the only handle for Unadvise later, so every helper must keep its
                 // own.
-                sinkHelper.m_dwCookie = tmp;
+                m_ConnectionPoint.Advise(sinkHelper, out sinkHelper.m_dwCookie);
                 // Only this event's delegate is set on the helper, and remove_StatusMessage
                 // matches on that field alone.
                 sinkHelper.m_StatusMessageDelegate = handler;
@@ -149,9 +131,7 @@ namespace vbVidCap {
                     this.Init();
                 }
                 __ezVidCap_SinkHelper sinkHelper = new __ezVidCap_SinkHelper();
-                int tmp = 0;
-                m_ConnectionPoint.Advise(sinkHelper, out tmp);
-                sinkHelper.m_dwCookie = tmp;
+                m_ConnectionPoint.Advise(sinkHelper, out sinkHelper.m_dwCookie);
                 sinkHelper.m_ErrorMessageDelegate = handler;
                 m_aEventSinkHelpers.Add(sinkHelper);
             } finally {
@@ -207,9 +187,7 @@ namespace vbVidCap {
                     this.Init();
                 }
                 __ezVidCap_SinkHelper sinkHelper = new __ezVidCap_SinkHelper();
-                int tmp = 0;
-                m_ConnectionPoint.Advise(sinkHelper, out tmp);
-                sinkHelper.m_dwCookie = tmp;
+                m_ConnectionPoint.Advise(sinkHelper, out sinkHelper.m_dwCookie);
                 sinkHelper.m_CaptureYieldDelegate = handler;
                 m_aEventSinkHelpers.Add(sinkHelper);
             } finally {
@@ -263,9 +241,7 @@ namespace vbVidCap {
                     this.Init();
                 }
                 __ezVidCap_SinkHelper sinkHelper = new __ezVidCap_SinkHelper();
-                int tmp = 0;
-                m_ConnectionPoint.Advise(sinkHelper, out tmp);
-                sinkHelper.m_dwCookie = tmp;
+                m_ConnectionPoint.Advise(sinkHelper, out sinkHelper.m_dwCookie);
                 sinkHelper.m_FrameCallbackDelegate = handler;
                 m_aEventSinkHelpers.Add(sinkHelper);
             } finally {
@@ -319,9 +295,7 @@ namespace vbVidCap {
                     this.Init();
                 }
                 __ezVidCap_SinkHelper sinkHelper = new __ezVidCap_SinkHelper();
-                int tmp = 0;
-                m_ConnectionPoint.Advise(sinkHelper, out tmp);
-                sinkHelper.m_dwCookie = tmp;
+                m_ConnectionPoint.Advise(sinkHelper, out sinkHelper.m_dwCookie);
                 sinkHelper.m_VideoStreamCallbackDelegate = handler;
                 m_aEventSinkHelpers.Add(sinkHelper);
             } finally {
@@ -377,9 +351,7 @@ namespace vbVidCap {
                     this.Init();
                 }
                 __ezVidCap_SinkHelper sinkHelper = new __ezVidCap_SinkHelper();
-                int tmp = 0;
-                m_ConnectionPoint.Advise(sinkHelper, out tmp);
-                sinkHelper.m_dwCookie = tmp;
+                m_ConnectionPoint.Advise(sinkHelper, out sinkHelper.m_dwCookie);
                 sinkHelper.m_WaveStreamCallbackDelegate = handler;
                 m_aEventSinkHelpers.Add(sinkHelper);
             } finally {
@@ -435,9 +407,7 @@ namespace vbVidCap {
                     this.Init();
                 }
                 __ezVidCap_SinkHelper sinkHelper = new __ezVidCap_SinkHelper();
-                int tmp = 0;
-                m_ConnectionPoint.Advise(sinkHelper, out tmp);
-                sinkHelper.m_dwCookie = tmp;
+                m_ConnectionPoint.Advise(sinkHelper, out sinkHelper.m_dwCookie);
                 sinkHelper.m_PreRollCompleteDelegate = handler;
                 m_aEventSinkHelpers.Add(sinkHelper);
             } finally {
