@@ -50,10 +50,6 @@ Public Class MiraiSpeech
 
     End Sub
     Public Sub RecoContext_Recognition(ByVal StreamNumber As Integer, ByVal StreamPosition As Object, ByVal RecognitionType As SpeechLib.SpeechRecognitionType, ByVal Result As ISpeechRecoResult)
-        Dim Text As String
-        Dim Value As Integer
-        Dim RecoItem As String
-        Dim nRuleName As String
         Dim nCount As Integer
 
 
@@ -61,16 +57,10 @@ Public Class MiraiSpeech
         If Not RecoEnabled Then Exit Sub
 
         'set values based on recognition result
-        Text = Result.PhraseInfo.GetText()
-        ' A phrase may have no properties or no child rule: then 0 and empty names.
-        If Result.PhraseInfo.Properties.Count() > 0 Then
-            Value = Result.PhraseInfo.Properties.Item(0).Value
-            RecoItem = Result.PhraseInfo.Properties.Item(0).Name()
-        End If
-        nRuleName = If(Result.PhraseInfo.Rule.Children.Count > 0, Result.PhraseInfo.Rule.Children.Item(0).Name, "")
         nCount = Result.PhraseInfo.Properties.Count()
         Dim e As New SKSpeechEventArgs(nCount)
-        e.RuleName = nRuleName
+        ' A phrase may have no child rule: then an empty name.
+        e.RuleName = If(Result.PhraseInfo.Rule.Children.Count > 0, Result.PhraseInfo.Rule.Children.Item(0).Name, "")
         Debug.WriteLine("1")
         For k As Integer = 0 To nCount - 1
             e.values(k) = Result.PhraseInfo.Properties.Item(k).Value()

@@ -80,16 +80,11 @@ namespace MiraiSpeechLib
 			// then.
 			if(!RecoEnabled) return;
 			
-			string resultString = Result.PhraseInfo.GetText(0, -1, true);
-			// A phrase may have no semantic property or no child rule: then 0 and empty names.
-			int direction = Result.PhraseInfo.Properties.Count > 0 ? Conversions.ToInteger(Result.PhraseInfo.Properties.Item(0).Value) : 0;
-			string itemname = Result.PhraseInfo.Properties.Count > 0 ? Result.PhraseInfo.Properties.Item(0).Name : "";
-			string RuleName = Result.PhraseInfo.Rule.Children.Count > 0 ? Result.PhraseInfo.Rule.Children.Item(0).Name : "";
-
 			int pcount = Result.PhraseInfo.Properties.Count;
 			//Alles Initialisieren:
 			SKSpeechEventArgs speechArgs = new SKSpeechEventArgs(pcount);
-			speechArgs.RuleName = RuleName;
+			// A phrase may have no child rule: then an empty name.
+			speechArgs.RuleName = Result.PhraseInfo.Rule.Children.Count > 0 ? Result.PhraseInfo.Rule.Children.Item(0).Name : "";
 			
 			Debug.WriteLine("1");
 			for (int i = 0; i <= pcount - 1; i++)
