@@ -11,8 +11,7 @@ Partial Public Module CxCore
     Public Function CV_RGB(ByVal r As Integer, ByVal g As Integer, ByVal b As Integer) As CvScalar
         ' OpenCV orders colour channels as blue, green, red, so r goes last of the three. The
         ' fourth channel is left at 0.
-        Dim rgb As New CvScalar(b, g, r, 0)
-        Return rgb
+        Return New CvScalar(b, g, r, 0)
     End Function
 
     'void cvEllipseBox( CvArr* img, CvBox2D box, CvScalar color, int thickness CV_DEFAULT(1),
@@ -107,7 +106,7 @@ Partial Public Module CxCore
     '/** scales and shifts array elements */
     '   CVAPI(void)  cvConvertScale( const CvArr* src, CvArr* dst,
     '                                   double scale CV_DEFAULT(1), double shift CV_DEFAULT(0) );
-    <DllImport("cxcore100.dll", EntryPoint:="cvConvertScale", CharSet:=CharSet.Ansi, CallingConvention:=CallingConvention.Cdecl)> _
+    <DllImport(CXCORE, EntryPoint:="cvConvertScale", CharSet:=CharSet.Ansi, CallingConvention:=CallingConvention.Cdecl)> _
     Public Sub cvConvertScale(ByVal src As IntPtr, ByVal dst As IntPtr, _
                               ByVal scale As Double, ByVal shift As Double)
     End Sub
@@ -118,7 +117,7 @@ Partial Public Module CxCore
     '  CVAPI(void) cvEllipse(CvArr * img, CvPoint center, CvSize axes, double angle,
     '    double start_angle, double end_angle, CvScalar color, int thickness CV_DEFAULT((int)1),
     '   int line_type CV_DEFAULT(8), int shift CV_DEFAULT(0))
-    <DllImport("cxcore100.dll", EntryPoint:="cvEllipse", CharSet:=CharSet.Ansi, CallingConvention:=CallingConvention.Cdecl)> _
+    <DllImport(CXCORE, EntryPoint:="cvEllipse", CharSet:=CharSet.Ansi, CallingConvention:=CallingConvention.Cdecl)> _
     Public Sub cvEllipse(ByVal img As IntPtr, ByVal center As CvPoint, _
                                   ByVal axes As CvSize, ByVal angle As Double, _
                                   ByVal start_angle As Double, ByVal end_angle As Double, _
