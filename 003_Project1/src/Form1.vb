@@ -266,7 +266,7 @@ Friend Class Form1
 
         ' e.Value is 1 when the grammar XML is not strict.
 
-        a = e.values(0).ToString
+        a = e.values(0)
 
         ' e.Words(0) contains recognized voice.
         ' e.Score contains score.
@@ -520,11 +520,9 @@ Friend Class Form1
         ' A zero-length return buffer means no reply text is read; the result is the MCI error
         ' code, 0 on success.
         Dim returnString As String = 1
-        Dim returnValue As Long
 
         ' Send the command to the MCI interface
-        returnValue = mciSendString(cmdString, returnString, 0, 0)
-        SendString = returnValue
+        SendString = mciSendString(cmdString, returnString, 0, 0)
     End Function
 
     Private Sub chkTcp_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkTcp.CheckedChanged
@@ -669,7 +667,7 @@ Friend Class Form1
 
             ' Scale step 1.1, at least 2 neighbouring hits, minimum face 30x30 pixels in the
             ' shrunk image.
-            faces = Cv.cvHaarDetectObjects(smallImg, mCascade, mStorage, 1.1, 2, 0 Or 0, New CvSize(30, 30))
+            faces = Cv.cvHaarDetectObjects(smallImg, mCascade, mStorage, 1.1, 2, 0, New CvSize(30, 30))
 
             'Faces Quest Time
             t = CxCore.cvGetTickCount - t
@@ -1067,7 +1065,7 @@ Friend Class Form1
             If chkDaruma.Checked Then
                 MsgBox("動画画面では終了しないで下さいね！")
                 ' The neck is centred before the motion loop starts; dg 0 sends bytes 0 and 0.
-                dg = "0"
+                dg = 0
                 Call neck()
                 Me.TopMost = True
                 Call daruma()
@@ -1114,7 +1112,7 @@ Friend Class Form1
                     If frame_copy = IntPtr.Zero Then
                         ' An 8-bit, 3-channel image with the input's origin, so the drawn motion
                         ' picture has the same orientation as the camera frame.
-                        frame_copy = CxCore.cvCreateImage(CvUtility.GetIplImageSize(image), 8, 3)
+                        frame_copy = CxCore.cvCreateImage(CvUtility.GetIplImageSize(image), CxTypes.IPL_DEPTH_8U, 3)
                         CxCore.cvZero(frame_copy)
                         CvUtility.SetIplImageOrigin(frame_copy, CvUtility.GetIplImageOrigin(image))
                     End If
@@ -1162,7 +1160,7 @@ Friend Class Form1
             For i = 0 To N - 1
                 CxCore.cvReleaseImage(buf(i))
 
-                buf(i) = CxCore.cvCreateImage(size, 8, 1)
+                buf(i) = CxCore.cvCreateImage(size, CxTypes.IPL_DEPTH_8U, 1)
                 CxCore.cvZero(buf(i))
             Next i
             CxCore.cvReleaseImage(mhi)
@@ -1172,8 +1170,8 @@ Friend Class Form1
 
             mhi = CxCore.cvCreateImage(size, CxTypes.IPL_DEPTH_32F, 1)
             CxCore.cvZero(mhi) ' clear MHI at the beginning
-            orient = CxCore.cvCreateImage(size, 32, 1)
-            segmask = CxCore.cvCreateImage(size, 32, 1)
+            orient = CxCore.cvCreateImage(size, CxTypes.IPL_DEPTH_32F, 1)
+            segmask = CxCore.cvCreateImage(size, CxTypes.IPL_DEPTH_32F, 1)
             mask = CxCore.cvCreateImage(size, CxTypes.IPL_DEPTH_8U, 1)
         End If
 
